@@ -437,7 +437,7 @@ Partial Class Form2
             ' Each x is the centre of a month column, 58 + (i − 0.5)·292/12. For i = 1 that is
             ' 1684/24 ≈ 70.2. The y scale of 17/(10 + 5·j) px per mm matches the right-axis
             ' labels. While evt0 is all zero, the line lies on the bottom edge.
-            Cli_Graphics.DrawLine(Pens.Green, (1100 + i * 584) / 24, 600 - 17 / (10 + j * 5) * evt0(i), (1684 + i * 584) / 24, 600 - 17 / (10 + j * 5) * evt0(i + 1))
+            Cli_Graphics.DrawLine(Pens.Green, CSng((1100 + i * 584) / 24), CSng(600 - 17 / (10 + j * 5) * evt0(i)), CSng((1684 + i * 584) / 24), CSng(600 - 17 / (10 + j * 5) * evt0(i + 1)))
         Next i
 
     End Sub
@@ -447,8 +447,8 @@ Partial Class Form2
         For i = 1 To 11
             ' Temperature uses 3.4 px per °C, so the 340 px plot height spans the 0–100 labels on
             ' the left axis.
-            Cli_Graphics.DrawLine(Pens.Red, (1100 + i * 584) / 24, 600 - 3.4 * clima.T(i), (1684 + i * 584) / 24, 600 - 3.4 * clima.T(i + 1))
-            Cli_Graphics.DrawLine(Pens.Blue, (1100 + i * 584) / 24, 600 - 17 / (10 + j * 5) * clima.lluvia(i), (1684 + i * 584) / 24, 600 - 17 / (10 + j * 5) * clima.lluvia(i + 1))
+            Cli_Graphics.DrawLine(Pens.Red, CSng((1100 + i * 584) / 24), CSng(600 - 3.4 * clima.T(i)), CSng((1684 + i * 584) / 24), CSng(600 - 3.4 * clima.T(i + 1)))
+            Cli_Graphics.DrawLine(Pens.Blue, CSng((1100 + i * 584) / 24), CSng(600 - 17 / (10 + j * 5) * clima.lluvia(i)), CSng((1684 + i * 584) / 24), CSng(600 - 17 / (10 + j * 5) * clima.lluvia(i + 1)))
         Next i
 
     End Sub
