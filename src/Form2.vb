@@ -9,7 +9,7 @@ Partial Class Form2
     Private nrBC1 As Integer
     Private ET0_name As String
 
-    Private EVT_method() As Boolean
+    Private EVT_method(4) As Boolean
 
     Public Cli_Graphics As Graphics
     Public Cli_ExtBox As Rectangle
@@ -30,6 +30,11 @@ Partial Class Form2
         RadioButton5.Enabled = False
 
         Button1.Enabled = False
+
+        ' CLIMOGRAMA draws in PictureBox1's bounds, with the plot in PictureBox2's.
+        Cli_ExtBox = PictureBox1.Bounds
+        Cli_IntBox = PictureBox2.Bounds
+        Cli_AbsFont = New Font("Comic Sans MS", 7)
 
         ' The climate arrays must be dimensioned before the first chart or Paint, because the
         ' drawing routines index clima.T and clima.lluvia from 1 to 12.
@@ -158,6 +163,7 @@ Partial Class Form2
                 clima.HRmed(jj + 1) = NullToNaN(DT_climate.Rows(jj)("RHavg"))
                 clima.HRmax(jj + 1) = NullToNaN(DT_climate.Rows(jj)("RHmax"))
                 clima.HRmin(jj + 1) = NullToNaN(DT_climate.Rows(jj)("RHmin"))
+                clima.Rs(jj + 1) = NullToNaN(DT_climate.Rows(jj)("RADIAC"))
                 clima.insola(jj + 1) = NullToNaN(DT_climate.Rows(jj)("Sunlight / h"))
                 clima.viento(jj + 1) = NullToNaN(DT_climate.Rows(jj)("Wind_speed"))
                 clima.lluvia(jj + 1) = NullToNaN(DT_climate.Rows(jj)("R / mm"))

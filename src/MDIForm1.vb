@@ -88,6 +88,10 @@ Friend Class MDIForm1
         ' checked.
         If CommonDialog1Open.FileName <> "" Then
             DataBase = CommonDialog1Open.FileName
+            ' CN was made from DataBase when Module7_ii was first used, so it is pointed at the
+            ' chosen file here.
+            CN.Close()
+            CN.ConnectionString = "Provider = Microsoft.Jet.OLEDB.4.0;Data Source=" & DataBase
 
             mnuSimBatchData.Enabled = True
             mnuSimKcb.Enabled = True

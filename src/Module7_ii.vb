@@ -452,10 +452,9 @@ Module Module7_ii
         ElseIf dia >= 10 Then
             cero_dia = ""
         End If
-        ' Mid from position 12 keeps the text of Now.ToString after its first 11 characters. What
-        ' that holds depends on the current culture's date and time format, and it becomes part of
-        ' every output table name.
-        fecha = CInt(DateTime.Now.Year()).ToString & "_" & cero_mes & CInt(DateTime.Now.Month).ToString & "_" & cero_dia & CInt(DateTime.Now.Day).ToString & "_" & Mid(DateTime.Now.ToString, 12, DateTime.Now.ToString.Length)
+        ' The time follows as hours, minutes and seconds in digits (14:05:09 gives 140509), so
+        ' every output table name is a plain name whatever the culture.
+        fecha = CInt(DateTime.Now.Year()).ToString & "_" & cero_mes & CInt(DateTime.Now.Month).ToString & "_" & cero_dia & CInt(DateTime.Now.Day).ToString & "_" & DateTime.Now.ToString("HHmmss")
 
     End Sub
     ''' <summary>
