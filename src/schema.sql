@@ -3,32 +3,32 @@
 --   sqlite3 MyData.mdb < schema.sql
 -- and open MyData.mdb with File > Data Base. Output_* tables are made by each batch run.
 
-CREATE TABLE Weather_Stations (Station TEXT, Climate_id INTEGER, latitude TEXT, longitude TEXT, [altitude / m] REAL, UTMx REAL, UTMy REAL);
+CREATE TABLE Weather_Stations (Station TEXT, Climate_id INTEGER, latitude TEXT, longitude TEXT, [altitude / m] FLOAT, UTMx FLOAT, UTMy FLOAT);
 
-CREATE TABLE Batch_Clim (Climate_id INTEGER, month INTEGER, Tavg REAL, Tmax REAL, Tmin REAL, RHavg REAL, RHmax REAL, RHmin REAL, RADIAC REAL, [Sunlight / h] REAL, Wind_speed REAL, [R / mm] REAL, [Rf / day] REAL, [ET0(DD) / mm] REAL, [ET0(Th) / mm] REAL, [ET0(PM) / mm] REAL, [ET0(Ha) / mm] REAL, [ET0(BC) / mm] REAL);
+CREATE TABLE Batch_Clim (Climate_id INTEGER, month INTEGER, Tavg FLOAT, Tmax FLOAT, Tmin FLOAT, RHavg FLOAT, RHmax FLOAT, RHmin FLOAT, RADIAC FLOAT, [Sunlight / h] FLOAT, Wind_speed FLOAT, [R / mm] FLOAT, [Rf / day] FLOAT, [ET0(DD) / mm] FLOAT, [ET0(Th) / mm] FLOAT, [ET0(PM) / mm] FLOAT, [ET0(Ha) / mm] FLOAT, [ET0(BC) / mm] FLOAT);
 
-CREATE TABLE Batch_Soil (Soil_id INTEGER, layer_id INTEGER, [top / cm] REAL, [bottom / cm] REAL, [sand (%)] REAL, [silt (%)] REAL, [clay (%)] REAL, WCgsat REAL, WCvfc REAL, WCvwp REAL, bdfc REAL, [stones (%)] REAL, [CCE (%)] REAL, [SOM (%)] REAL, [Gypsum (%)] REAL, [log pCO2] REAL);
+CREATE TABLE Batch_Soil (Soil_id INTEGER, layer_id INTEGER, [top / cm] FLOAT, [bottom / cm] FLOAT, [sand (%)] FLOAT, [silt (%)] FLOAT, [clay (%)] FLOAT, WCgsat FLOAT, WCvfc FLOAT, WCvwp FLOAT, bdfc FLOAT, [stones (%)] FLOAT, [CCE (%)] FLOAT, [SOM (%)] FLOAT, [Gypsum (%)] FLOAT, [log pCO2] FLOAT);
 
 -- Annual crops (Crop_id >= 100): 12 monthly rows a Crop_id, written by Tools > Annual Crop Coefficients.
-CREATE TABLE Batch_Annual_Crops_Growth (Crop_id INTEGER, month INTEGER, Kcb REAL, [rd / cm] REAL, shaded_area REAL);
-CREATE TABLE Batch_Annual_Crops_Irrigat (Irrigat_id INTEGER, [Ijan / mm] REAL, [Ifeb / mm] REAL, [Imar / mm] REAL, [Iapr / mm] REAL, [Imay / mm] REAL, [Ijun / mm] REAL, [Ijul / mm] REAL, [Iaug / mm] REAL, [Isep / mm] REAL, [Ioct / mm] REAL, [Inov / mm] REAL, [Idec / mm] REAL, [Ifjan / day] REAL, [Iffeb / day] REAL, [Ifmar / day] REAL, [Ifapr / day] REAL, [Ifmay / day] REAL, [Ifjun / day] REAL, [Ifjul / day] REAL, [Ifaug / day] REAL, [Ifsep / day] REAL, [Ifoct / day] REAL, [Ifnov / day] REAL, [Ifdec / day] REAL, wetted_soil REAL, [%ET1] REAL, [%ET2] REAL, [%ET3] REAL, [%ET4] REAL);
+CREATE TABLE Batch_Annual_Crops_Growth (Crop_id INTEGER, month INTEGER, Kcb FLOAT, [rd / cm] FLOAT, shaded_area FLOAT);
+CREATE TABLE Batch_Annual_Crops_Irrigat (Irrigat_id INTEGER, [Ijan / mm] FLOAT, [Ifeb / mm] FLOAT, [Imar / mm] FLOAT, [Iapr / mm] FLOAT, [Imay / mm] FLOAT, [Ijun / mm] FLOAT, [Ijul / mm] FLOAT, [Iaug / mm] FLOAT, [Isep / mm] FLOAT, [Ioct / mm] FLOAT, [Inov / mm] FLOAT, [Idec / mm] FLOAT, [Ifjan / day] FLOAT, [Iffeb / day] FLOAT, [Ifmar / day] FLOAT, [Ifapr / day] FLOAT, [Ifmay / day] FLOAT, [Ifjun / day] FLOAT, [Ifjul / day] FLOAT, [Ifaug / day] FLOAT, [Ifsep / day] FLOAT, [Ifoct / day] FLOAT, [Ifnov / day] FLOAT, [Ifdec / day] FLOAT, wetted_soil FLOAT, [%ET1] FLOAT, [%ET2] FLOAT, [%ET3] FLOAT, [%ET4] FLOAT);
 
 -- Tree crops (Crop_id < 100): one row a Crop_id.
-CREATE TABLE Batch_Tree_Crops_Growth (Crop_id INTEGER, [rd / cm] REAL, Kcbjan REAL, Kcbfeb REAL, Kcbmar REAL, Kcbapr REAL, Kcbmay REAL, Kcbjun REAL, Kcbjul REAL, Kcbaug REAL, Kcbsep REAL, Kcboct REAL, Kcbnov REAL, Kcbdec REAL, Shaded_Area_fraction REAL);
-CREATE TABLE Batch_Tree_Crops_Irrigat (Irrigat_id INTEGER, [Iannual / mm] REAL, [Ijan / Iannual] REAL, [Ifeb / Iannual] REAL, [Imar / Iannual] REAL, [Iapr / Iannual] REAL, [Imay / Iannual] REAL, [Ijun / Iannual] REAL, [Ijul / Iannual] REAL, [Iaug / Iannual] REAL, [Isep / Iannual] REAL, [Ioct / Iannual] REAL, [Inov / Iannual] REAL, [Idec / Iannual] REAL, [Ifannual / day] REAL, [Ifjan / Ifannual] REAL, [Iffeb / Ifannual] REAL, [Ifmar / Ifannual] REAL, [Ifapr / Ifannual] REAL, [Ifmay / Ifannual] REAL, [Ifjun / Ifannual] REAL, [Ifjul / Ifannual] REAL, [Ifaug / Ifannual] REAL, [Ifsep / Ifannual] REAL, [Ifoct / Ifannual] REAL, [Ifnov / Ifannual] REAL, [Ifdec / Ifannual] REAL, wetted_soil REAL, [%ET1] REAL, [%ET2] REAL, [%ET3] REAL, [%ET4] REAL);
+CREATE TABLE Batch_Tree_Crops_Growth (Crop_id INTEGER, [rd / cm] FLOAT, Kcbjan FLOAT, Kcbfeb FLOAT, Kcbmar FLOAT, Kcbapr FLOAT, Kcbmay FLOAT, Kcbjun FLOAT, Kcbjul FLOAT, Kcbaug FLOAT, Kcbsep FLOAT, Kcboct FLOAT, Kcbnov FLOAT, Kcbdec FLOAT, Shaded_Area_fraction FLOAT);
+CREATE TABLE Batch_Tree_Crops_Irrigat (Irrigat_id INTEGER, [Iannual / mm] FLOAT, [Ijan / Iannual] FLOAT, [Ifeb / Iannual] FLOAT, [Imar / Iannual] FLOAT, [Iapr / Iannual] FLOAT, [Imay / Iannual] FLOAT, [Ijun / Iannual] FLOAT, [Ijul / Iannual] FLOAT, [Iaug / Iannual] FLOAT, [Isep / Iannual] FLOAT, [Ioct / Iannual] FLOAT, [Inov / Iannual] FLOAT, [Idec / Iannual] FLOAT, [Ifannual / day] FLOAT, [Ifjan / Ifannual] FLOAT, [Iffeb / Ifannual] FLOAT, [Ifmar / Ifannual] FLOAT, [Ifapr / Ifannual] FLOAT, [Ifmay / Ifannual] FLOAT, [Ifjun / Ifannual] FLOAT, [Ifjul / Ifannual] FLOAT, [Ifaug / Ifannual] FLOAT, [Ifsep / Ifannual] FLOAT, [Ifoct / Ifannual] FLOAT, [Ifnov / Ifannual] FLOAT, [Ifdec / Ifannual] FLOAT, wetted_soil FLOAT, [%ET1] FLOAT, [%ET2] FLOAT, [%ET3] FLOAT, [%ET4] FLOAT);
 
-CREATE TABLE Batch_Wat (Water_id INTEGER, month INTEGER, [sodium / mM] REAL, [potassium / mM] REAL, [calcium / mM] REAL, [magnesium / mM] REAL, [chloride / mM] REAL, [nitrate / mM] REAL, [sulfate / mM] REAL, [alkalinity / mN] REAL);
+CREATE TABLE Batch_Wat (Water_id INTEGER, month INTEGER, [sodium / mM] FLOAT, [potassium / mM] FLOAT, [calcium / mM] FLOAT, [magnesium / mM] FLOAT, [chloride / mM] FLOAT, [nitrate / mM] FLOAT, [sulfate / mM] FLOAT, [alkalinity / mN] FLOAT);
 
 -- A table of simulation cases; Simulations > Batch Data runs the table whose name it is given.
 -- ET0 assessment: 0 Thornthwaite, 1 Penman-Monteith, 2 Hargreaves, 3 Blaney-Criddle, 4 the ET0(DD) column.
 -- The last six columns are 0/1 flags for the soil solutions to compute.
-CREATE TABLE Batch_Simulations (FID INTEGER, Climate_id INTEGER, Soil_id INTEGER, Water_id INTEGER, Irrigat_id INTEGER, Crop_id INTEGER, [sim_depth / cm] REAL, [devap / cm] REAL, layers INTEGER, pedotransfer INTEGER, [ET0 assessment] INTEGER, [Mean field moisture] INTEGER, [Mean field capacity] INTEGER, [Mean saturation] INTEGER, Drainage INTEGER, [Point field capacity] INTEGER, [Point saturation] INTEGER);
+CREATE TABLE Batch_Simulations (FID INTEGER, Climate_id INTEGER, Soil_id INTEGER, Water_id INTEGER, Irrigat_id INTEGER, Crop_id INTEGER, [sim_depth / cm] FLOAT, [devap / cm] FLOAT, layers INTEGER, pedotransfer INTEGER, [ET0 assessment] INTEGER, [Mean field moisture] INTEGER, [Mean field capacity] INTEGER, [Mean saturation] INTEGER, Drainage INTEGER, [Point field capacity] INTEGER, [Point saturation] INTEGER);
 
 -- The crops of each yearly rotation, in order (crop_order), for Tools > Annual Crop Coefficients.
-CREATE TABLE Annual_Crops_Rotation (Crop_id INTEGER, crop_order INTEGER, crop TEXT, sowing_day INTEGER, sowing_month INTEGER, [duration / day] INTEGER, stage1_frac REAL, stage2_frac REAL, stage3_frac REAL, stage4_frac REAL, Kcb1 REAL, Kcb2 REAL, Kcb3 REAL, Kcb4 REAL, [rd_max / cm] REAL, shaded_area_max REAL);
+CREATE TABLE Annual_Crops_Rotation (Crop_id INTEGER, crop_order INTEGER, crop TEXT, sowing_day INTEGER, sowing_month INTEGER, [duration / day] INTEGER, stage1_frac FLOAT, stage2_frac FLOAT, stage3_frac FLOAT, stage4_frac FLOAT, Kcb1 FLOAT, Kcb2 FLOAT, Kcb3 FLOAT, Kcb4 FLOAT, [rd_max / cm] FLOAT, shaded_area_max FLOAT);
 
 -- log K at 25 C, read by position into K(1..30). A log K of 0 switches a pair off.
-CREATE TABLE Thermo_Constants (Const_id INTEGER, log_K_termo REAL);
+CREATE TABLE Thermo_Constants (Const_id INTEGER, log_K_termo FLOAT);
 INSERT INTO Thermo_Constants VALUES (1, -1.468); -- CO2(g) = CO2(aq)
 INSERT INTO Thermo_Constants VALUES (2, -14.0); -- H2O = H+ + OH-
 INSERT INTO Thermo_Constants VALUES (3, -6.352); -- CO2(aq) + H2O = H+ + HCO3-
@@ -62,7 +62,7 @@ INSERT INTO Thermo_Constants VALUES (30, 2.98); -- MgCO3
 
 -- Charge (as a magnitude) and equivalent conductance (S cm2/eq, 25 C) by position: ion(1..12),
 -- then the ion pairs parion(1..12) (OH-, Cl-, NO3- pairs of Na, K, Ca, Mg), whose conductance is not counted.
-CREATE TABLE Ion_Parameters (Ion_id INTEGER, charge REAL, conduct REAL);
+CREATE TABLE Ion_Parameters (Ion_id INTEGER, charge FLOAT, conduct FLOAT);
 INSERT INTO Ion_Parameters VALUES (1, 1, 349.8); -- H+
 INSERT INTO Ion_Parameters VALUES (2, 1, 198.6); -- OH-
 INSERT INTO Ion_Parameters VALUES (3, 1, 50.1); -- Na+
@@ -89,6 +89,6 @@ INSERT INTO Ion_Parameters VALUES (23, 1, 0); -- CaNO3+
 INSERT INTO Ion_Parameters VALUES (24, 1, 0); -- MgNO3+
 
 -- EC (dS/m) = especifica + incremento * sum of charge * conductance * 1000 * concentration (mol/l).
-CREATE TABLE Coeff_EC_Equation (Coeff_id INTEGER, value REAL);
+CREATE TABLE Coeff_EC_Equation (Coeff_id INTEGER, value FLOAT);
 INSERT INTO Coeff_EC_Equation VALUES (1, 0);
 INSERT INTO Coeff_EC_Equation VALUES (2, 0.001);

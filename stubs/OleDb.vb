@@ -20,8 +20,10 @@ Namespace Global.System.Data.OleDb
             End Get
             Set(ByVal value As String)
                 Dim parts As New Common.DbConnectionStringBuilder()
+                Dim source As Object = Nothing
                 parts.ConnectionString = value
-                Sqlite.ConnectionString = "Data Source=" & parts("Data Source")
+                parts.TryGetValue("Data Source", source)
+                Sqlite.ConnectionString = "Data Source=" & source
             End Set
         End Property
 

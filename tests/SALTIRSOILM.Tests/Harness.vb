@@ -2,6 +2,8 @@ Imports System.IO
 Imports System.Threading
 Imports Mono.Data.Sqlite
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Runs the program's forms as a user does: on a thread of their own, answering each message box
 ''' and cancelling each file dialog they open, on a database made from the shipped schema.
@@ -19,7 +21,7 @@ Friend Module Harness
         "(1,7,24,31,18,52,78,30,26,11,2.2,15,2,160),(1,8,24,31,18,55,80,32,22,10,2,20,3,140),(1,9,20,26,14,62,85,38,17,8,1.8,40,5,95)," &
         "(1,10,15,20,10,70,88,45,12,6,1.8,55,7,55),(1,11,10,15,5,75,90,52,8,5,2,50,6,30),(1,12,7,12,2,78,92,58,6,4,2,45,7,20);"
 
-    Private ReadOnly Output As String = Path.GetDirectoryName(GetType(Harness).Assembly.Location)
+    Private ReadOnly Output As String = AppDomain.CurrentDomain.BaseDirectory
 
     Public Sub OnUiThread(ByVal steps As Action)
         Dim failure As Exception = Nothing
