@@ -17,18 +17,27 @@ Public Class BatchSimulationTests
         Return Query(file, "SELECT * FROM " & table)
     End Function
 
-    <Fact>
-    Public Sub AnAnnualAndATreeCaseFillEveryOutputTableAndTheirWaterBalancesClose()
-        Dim file As String = NewDatabase(Cases)
-        UseDatabase(file)
+    ''' <summary>
+    ''' Runs the named table from the batch window and returns the messages it showed.
+    ''' </summary>
+    Private Shared Function RunBatch(ByVal table As String) As List(Of String)
+        Dim messages As List(Of String) = Nothing
         OnUiThread(
             Sub()
                 Dim form As Form5 = MyProject.Forms.Form5
                 form.Show()
-                form.TextBox1.Text = "Batch_Simulations"
-                Assert.Contains("The batch simulation has ended", Answering(AddressOf form.Button1.PerformClick).Single())
+                form.TextBox1.Text = table
+                messages = Answering(AddressOf form.Button1.PerformClick)
                 form.Close()
             End Sub)
+        Return messages
+    End Function
+
+    <Fact>
+    Public Sub AnAnnualAndATreeCaseFillEveryOutputTableAndTheirWaterBalancesClose()
+        Dim file As String = NewDatabase(Cases)
+        UseDatabase(file)
+        Assert.Contains("The batch simulation has ended", RunBatch("Batch_Simulations").Single())
 
         Assert.Equal(24, Output(file, "WBal").Rows.Count)
         Assert.Equal(24, Output(file, "Moist").Rows.Count)
@@ -58,16 +67,9 @@ Public Class BatchSimulationTests
             "INSERT INTO Batch_Simulations SELECT FID + 2, 7, Soil_id, Water_id, Irrigat_id, Crop_id, [sim_depth / cm], [devap / cm], layers, pedotransfer, [ET0 assessment], 1, 0, 0, 0, 0, 0 FROM Batch_Simulations;" &
             "UPDATE Batch_Simulations SET FID = 5 - FID WHERE FID IN (2, 3);")
         UseDatabase(file)
-        OnUiThread(
-            Sub()
-                Dim form As Form5 = MyProject.Forms.Form5
-                form.Show()
-                form.TextBox1.Text = "Batch_Simulations"
-                Dim messages As List(Of String) = Answering(AddressOf form.Button1.PerformClick)
-                Assert.Contains("Missed climate data", messages.First())
-                Assert.Contains("The batch simulation has ended", messages.Last())
-                form.Close()
-            End Sub)
+        Dim messages As List(Of String) = RunBatch("Batch_Simulations")
+        Assert.Contains("Missed climate data", messages.First())
+        Assert.Contains("The batch simulation has ended", messages.Last())
         Assert.Equal({"1", "2"}, Output(file, "WBsum").Rows.Cast(Of DataRow)().Select(Function(r) r("FID").ToString()))
     End Sub
 
@@ -75,14 +77,7 @@ Public Class BatchSimulationTests
     Public Sub AnEmptyTableNameOnlyShowsTheMessage()
         Dim file As String = NewDatabase(Cases)
         UseDatabase(file)
-        OnUiThread(
-            Sub()
-                Dim form As Form5 = MyProject.Forms.Form5
-                form.Show()
-                form.TextBox1.Text = " "
-                Assert.Contains("Write the name of the table of simulation cases", Answering(AddressOf form.Button1.PerformClick).Single())
-                form.Close()
-            End Sub)
+        Assert.Contains("Write the name of the table of simulation cases", RunBatch(" ").Single())
         Assert.Equal(0, Query(file, "SELECT name FROM sqlite_master WHERE name LIKE 'Output%'").Rows.Count)
     End Sub
 
