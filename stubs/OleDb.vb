@@ -14,10 +14,7 @@ Namespace Global.System.Data.OleDb
         ''' <summary>
         ''' Only the Data Source of the OLE DB string is kept: it names the SQLite file.
         ''' </summary>
-        Public Property ConnectionString As String
-            Get
-                Return Sqlite.ConnectionString
-            End Get
+        Public WriteOnly Property ConnectionString As String
             Set(ByVal value As String)
                 Dim parts As New Common.DbConnectionStringBuilder()
                 Dim source As Object = Nothing
@@ -48,7 +45,6 @@ Namespace Global.System.Data.OleDb
 
     Public Class OleDbCommand
         Friend ReadOnly Sqlite As New SqliteCommand()
-        Private linked As OleDbConnection
 
         Public Sub New()
         End Sub
@@ -67,12 +63,8 @@ Namespace Global.System.Data.OleDb
             End Set
         End Property
 
-        Public Property Connection As OleDbConnection
-            Get
-                Return linked
-            End Get
+        Public WriteOnly Property Connection As OleDbConnection
             Set(ByVal value As OleDbConnection)
-                linked = value
                 Sqlite.Connection = value.Sqlite
             End Set
         End Property
