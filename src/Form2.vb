@@ -263,6 +263,7 @@ Partial Class Form2
         For i = 0 To 4
             EVT_method(i) = False
         Next i
+        Button1.Enabled = False
 
         RadioButton1.Checked = False
         RadioButton2.Checked = False
@@ -379,6 +380,7 @@ Partial Class Form2
     ''' </summary>
     Sub CLIMOGRAMA()
         'Creación de escala
+        If Cli_Graphics IsNot Nothing Then Cli_Graphics.Dispose()
         Cli_Graphics = Me.CreateGraphics()
         Cli_Graphics.FillRectangle(Brushes.White, Cli_ExtBox)
         Cli_Graphics.DrawRectangle(Pens.Black, Cli_ExtBox)

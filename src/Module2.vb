@@ -143,7 +143,7 @@ Module Module2
 		For mes = 1 To 12
 			
 			' Cálculo de la evapotranspiración mensual Thornthwaite
-			evt0(mes) = duracionmes(mes) * 0.044444444444444446 * (10 * clima.T(mes) / IQ) ^ a * HORAS_DE_LUZ(clima.latitud, mes)
+			evt0(mes) = duracionmes(mes) * 0.044444444444444446 * (10 * Math.Max(0, clima.T(mes)) / IQ) ^ a * HORAS_DE_LUZ(clima.latitud, mes)
 			
 		Next mes
 		
@@ -156,8 +156,8 @@ Module Module2
 		IQ = 0
 		For mes = 1 To 12
 			' A monthly temperature of 15 adds about 5.28, so twelve such months give IQ ≈ 63.3. A
-			' negative temperature raised to 1.514 yields NaN, which then spreads to every month.
-			IQ = IQ + (clima.T(mes) / 5) ^ 1.514
+			' month below 0 °C counts as 0 °C, so it adds nothing here and has no ET0.
+			IQ = IQ + (Math.Max(0, clima.T(mes)) / 5) ^ 1.514
 		Next mes
 		
 	End Sub
@@ -589,7 +589,7 @@ Module Module2
 			f(mes) = p(mes) * (0.46 * clima.T(mes) + 8.13)
 			
 			' Proporción de horas de sol brillante
-			nN(mes) = clima.insola(mes) / p(mes)
+			nN(mes) = clima.insola(mes) / HORAS_DE_LUZ(clima.latitud, mes)
 			
 			' Obtención del coeficiente ponderal
 			

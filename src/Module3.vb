@@ -292,7 +292,7 @@ Module Module3
 
         ' The full value 1 applies up to 7.5 mm. kp3 falls linearly to 0 at 10 mm, then kp2 to 0
         ' at 15 mm, then kp1 to 0 at 30 mm; for example, 12 mm gives kp3 0 and kp2 0.6. Above 30
-        ' mm kp1 turns negative, e.g. 45 mm gives -1.
+        ' mm kp1 stays at 0.
         For mes = 1 To 12
             'Calculo del coeficiente de adelgazamiento kp3 y kp2
             If (dPR(mes) > 7.5 And dPR(mes) <= 10) Then kp(3, mes) = (10 - dPR(mes)) / 2.5
@@ -303,7 +303,7 @@ Module Module3
             If (dPR(mes) > 15) Then
                 kp(3, mes) = 0
                 kp(2, mes) = 0
-                kp(1, mes) = (30 - dPR(mes)) / 15
+                kp(1, mes) = System.Math.Max(0, (30 - dPR(mes)) / 15)
             End If
         Next
 

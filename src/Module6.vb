@@ -179,7 +179,7 @@ Module Module6
         For i = 3 To 9
             ion(i).Ctotal = factor_mens(month_Renamed, i) * CTmens(month_Renamed, i) / 1000.0#
         Next i
-        Alk = factor_sat_mens(month_Renamed, 10) * alcmens(month_Renamed) / 1000.0#
+        Alk = factor_mens(month_Renamed, 10) * alcmens(month_Renamed) / 1000.0#
 
     End Sub
     Public Sub MODQUIM()

@@ -66,8 +66,8 @@ Module Module7_ii
         'Establecimiento de las simulaciones a realizar en el lote
 
         For sim = 0 To Nsim - 1
-            ' Once any Catch below sets sim_error, every later case is skipped and the loop leaves
-            ' at the next iteration.
+            ' Once any Catch below sets sim_error, the loop leaves before this case runs the model
+            ' or writes a row, and every later case is skipped.
             If Not sim_error Then
                 ' Each FID must convert to an integer. A non-numeric FID throws here, outside any
                 ' Try.
@@ -312,6 +312,7 @@ Module Module7_ii
                     MsgBox(Err.Description, vbInformation, "SALTIRSOIL_M")
                     sim_error = True
                 End Try
+                If sim_error Then Exit For
 
                 MACHEPS()
                 DATOS_SUELO()

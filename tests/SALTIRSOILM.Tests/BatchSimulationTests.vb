@@ -52,6 +52,15 @@ Public Class BatchSimulationTests
         Assert.Equal({"1 mean field moisture", "1 drainage", "2 mean field capacity", "2 point saturation"},
                      Output(file, "SSol").Rows.Cast(Of DataRow)().Select(Function(r) r("FID") & " " & r("soil solution")))
         Assert.Equal(48, Output(file, "Salt").Rows.Count)
+        ' The irrigation water is the same every month, so each month concentrates every ion by
+        ' one factor. Calcite and gypsum leave alkalinity - 2 calcium + 2 sulfate as it was:
+        ' 3.7 - 8 + 6 in the water.
+        For Each month As DataRow In Output(file, "Salt").Rows
+            Assert.Equal(1.7 * CDbl(month("chloride / mM")) / 12, CDbl(month("alkalinity / mN")) - 2 * CDbl(month("calcium / mM")) + 2 * CDbl(month("sulfate / mM")), 6)
+        Next
+        ' The tree case ran last; its July takes 60 mm of irrigation and 2 of rain, and past 30 mm
+        ' the evaporation coefficient keeps only the first day's term.
+        Assert.Equal(Kedia(0), Kemax(7), 9)
 
         ' Chloride stays in solution, so the drainage water holds the irrigation water's chloride
         ' concentrated by irrigation over drainage.
@@ -61,7 +70,7 @@ Public Class BatchSimulationTests
     End Sub
 
     <Fact>
-    Public Sub ACaseWithoutTwelveMonthsOfClimateStopsTheBatchAfterIt()
+    Public Sub ACaseWithoutTwelveMonthsOfClimateWritesNothingAndStopsTheBatch()
         Dim file As String = NewDatabase(Cases &
             "INSERT INTO Batch_Clim (Climate_id, month, [R / mm], [Rf / day], [ET0(DD) / mm]) SELECT 7, month, [R / mm], [Rf / day], [ET0(DD) / mm] FROM Batch_Clim WHERE month <= 6;" &
             "INSERT INTO Batch_Simulations SELECT FID + 2, 7, Soil_id, Water_id, Irrigat_id, Crop_id, [sim_depth / cm], [devap / cm], layers, pedotransfer, [ET0 assessment], 1, 0, 0, 0, 0, 0 FROM Batch_Simulations;" &
@@ -70,7 +79,8 @@ Public Class BatchSimulationTests
         Dim messages As List(Of String) = RunBatch("Batch_Simulations")
         Assert.Contains("Missed climate data", messages.First())
         Assert.Contains("The batch simulation has ended", messages.Last())
-        Assert.Equal({"1", "2"}, Output(file, "WBsum").Rows.Cast(Of DataRow)().Select(Function(r) r("FID").ToString()))
+        Assert.Equal({"1"}, Output(file, "WBsum").Rows.Cast(Of DataRow)().Select(Function(r) r("FID").ToString()))
+        Assert.Equal(12, Output(file, "WBal").Rows.Count)
     End Sub
 
     <Fact>

@@ -30,6 +30,9 @@ Public Class ReferenceEvapotranspirationTests
                         Assert.Equal(monthly(m), written(m), 6)
                     Next
                 Next
+                ' July's minimum humidity of 30 %, 11 h of sunshine in about 14.8 h of daylight and
+                ' 2.2 m/s of wind take FAO-24's middle row for Blaney-Criddle.
+                Assert.Equal(31 * (-2.15 + 1.38 * Module2.f(7)), evt0(7), 9)
 
                 ' The default data are the ET0(DD) column itself, so there is nothing to annotate.
                 form.RadioButton5.PerformClick()
@@ -52,6 +55,27 @@ Public Class ReferenceEvapotranspirationTests
                 Assert.Contains("have not been found in table 'Batch_Clim'", messages.Single())
                 Assert.Equal({False, False, False, False, False}, Enabled(form))
                 Assert.False(form.Button1.Enabled)
+                form.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FreezingMonthsGiveNoThornthwaiteET0AndANewStationAsksForAMethodAgain()
+        UseDatabase(NewDatabase(Station & "INSERT INTO Weather_Stations VALUES ('Cold', 2, '413730', '003740', 200, 0, 0);" &
+            "INSERT INTO Batch_Clim (Climate_id, month, Tavg, [R / mm]) SELECT 2, month, Tavg - 8, [R / mm] FROM Batch_Clim WHERE Climate_id = 1;"))
+        OnUiThread(
+            Sub()
+                Dim form As Form2 = MyProject.Forms.Form2
+                form.Show()
+                form.ComboBox1.SelectedItem = "Lleida"
+                form.RadioButton1.PerformClick()
+                form.ComboBox1.SelectedItem = "Cold"
+                Assert.False(form.Button1.Enabled)
+
+                ' January at -2 C and December at -1 C.
+                form.RadioButton1.PerformClick()
+                Assert.Equal({0.0, 0.0}, {evt0(1), evt0(12)})
+                Assert.InRange(evt0(7), 100, 200)
                 form.Close()
             End Sub)
     End Sub
