@@ -499,7 +499,7 @@ Module Module1
         If anumber < 0 Then anumber += 1
         DECI = anumber
     End Function
-    Function month_Renamed(ByRef mes As String) As Short
+    Function NUMERO_MES(ByRef mes As String) As Short
         'regresa el numero del mes, dado el nombre del mes
         Dim imes As Short
         Dim vmes As Object = New Object() {"enero", "febrero", "marzo", "abril", "mayo", "junio", "julio", "agosto", "septiembre", "octubre", "noviembre", "diciembre"}
@@ -510,7 +510,7 @@ Module Module1
         Do While mes <> vmes(imes)
             imes = imes + 1
         Loop
-        month_Renamed = imes + 1
+        NUMERO_MES = imes + 1
 
     End Function
     Public Function MESC(ByRef mes_hidrologico As Short) As Short

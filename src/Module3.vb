@@ -270,17 +270,17 @@ Module Module3
         COEF_MAX()
 
         'COEFICIENTES KEDIA CORRESPONDIENTES A CADA PERIODO
-        For day_Renamed = 0 To 3
+        For dia = 0 To 3
             ' Gives about 1.086, 0.722, 0.480 and 0.319 for days 0 to 3.
-            Kedia(day_Renamed) = System.Math.Exp(0.0822 - 0.4082 * day_Renamed)
+            Kedia(dia) = System.Math.Exp(0.0822 - 0.4082 * dia)
         Next
 
 
         For mes = 1 To 12
             ' kp is reset to 1 on every call because the steps below only lower entries. Without
             ' the reset, zeros from a previous call would persist.
-            For day_Renamed = 1 To 3 'inicializacion de los coeficientes de adelgazamiento
-                kp(day_Renamed, mes) = 1 'igualandose a 1.
+            For dia = 1 To 3 'inicializacion de los coeficientes de adelgazamiento
+                kp(dia, mes) = 1 'igualandose a 1.
             Next
         Next
 
@@ -353,7 +353,7 @@ Module Module3
     Public cultpeq As Short
     Public periodo As Short
     Public periodopeq As Short
-    Public day_Renamed As Short
+    Public dia As Short
 
     '  Kcbetapa(4) coeficiente basal medio que tendría que presentarse para el cultivo
     '              bajo un desarrollo estándar (Condiciones meteorológicas en cada año
@@ -366,7 +366,7 @@ Module Module3
     Public rfretot As Double
     Public rfrefrac() As Double
     ''' <summary>
-    ''' The loop counters mes, cult, periodo and day_Renamed are shared module variables, so a
+    ''' The loop counters mes, cult, periodo and dia are shared module variables, so a
     ''' routine called from inside one of these loops changes the caller's counter. COEF_MAX, for
     ''' example, leaves mes at 13.
     ''' </summary>

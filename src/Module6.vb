@@ -132,41 +132,41 @@ Module Module6
 
     End Sub
     ''' <summary>
-    ''' month_Renamed must be 1 to 12, because month_Renamed-1 indexes yeso_mensual.
+    ''' mes must be 1 to 12, because mes-1 indexes yeso_mensual.
     ''' </summary>
-    Public Sub ANALITICA_AGUA_X_FACTOR_MENSUAL_ION(ByRef month_Renamed As Short)
+    Public Sub ANALITICA_AGUA_X_FACTOR_MENSUAL_ION(ByRef mes As Short)
 
         Select Case sol
             Case 1
                 For i = 3 To 10
-                    factor_mens(month_Renamed, i) = factor_shc_mens(month_Renamed, i)
+                    factor_mens(mes, i) = factor_shc_mens(mes, i)
                 Next i
 
             Case 2
                 For i = 3 To 10
-                    factor_mens(month_Renamed, i) = factor_cc_mens(month_Renamed, i)
+                    factor_mens(mes, i) = factor_cc_mens(mes, i)
                 Next i
 
             Case 3
                 For i = 3 To 10
-                    factor_mens(month_Renamed, i) = factor_sat_mens(month_Renamed, i)
+                    factor_mens(mes, i) = factor_sat_mens(mes, i)
                 Next i
 
             Case 4
                 For i = 3 To 10
-                    factor_mens(month_Renamed, i) = factor_shc(month_Renamed, capas_factor_cc, i)
+                    factor_mens(mes, i) = factor_shc(mes, capas_factor_cc, i)
                 Next i
 
             Case 5
                 For i = 3 To 10
-                    factor_mens(month_Renamed, i) = factor_cc(month_Renamed, capas_factor_cc, i)
+                    factor_mens(mes, i) = factor_cc(mes, capas_factor_cc, i)
                 Next i
 
             Case 6
                 For i = 3 To 10
                     ' Rescales the field-capacity factor by the ratio of field-capacity water to
                     ' saturation water.
-                    factor_mens(month_Renamed, i) = factor_cc(month_Renamed, capas_factor_cc, i) * suelo.Hvcc(capas_factor_cc) / (suelo.dapcc(capas_factor_cc) * suelo.Hgsat(capas_factor_cc))
+                    factor_mens(mes, i) = factor_cc(mes, capas_factor_cc, i) * suelo.Hvcc(capas_factor_cc) / (suelo.dapcc(capas_factor_cc) * suelo.Hgsat(capas_factor_cc))
                 Next i
         End Select
 
@@ -174,12 +174,12 @@ Module Module6
         CaCO3s = 10 * carbonato / (Hg_sol_sim * Mcalc)
         ' For month 1 this reads row 0, set just above to the annual gypsum. Later months read the
         ' previous month's row, so months must be run in order.
-        CaSO4s = 10 * yeso_mensual(month_Renamed - 1, sol) / (Hg_sol_sim * Myeso)
+        CaSO4s = 10 * yeso_mensual(mes - 1, sol) / (Hg_sol_sim * Myeso)
 
         For i = 3 To 9
-            ion(i).Ctotal = factor_mens(month_Renamed, i) * CTmens(month_Renamed, i) / 1000.0#
+            ion(i).Ctotal = factor_mens(mes, i) * CTmens(mes, i) / 1000.0#
         Next i
-        Alk = factor_mens(month_Renamed, 10) * alcmens(month_Renamed) / 1000.0#
+        Alk = factor_mens(mes, 10) * alcmens(mes) / 1000.0#
 
     End Sub
     Public Sub MODQUIM()
