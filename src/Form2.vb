@@ -103,11 +103,11 @@ Partial Class Form2
         Catch
             MsgBox("Missed data!", vbExclamation, "SALTIRSOIL_M")
         End Try
-        clima.altitud = NullToNaN(DT_location.Rows(0)("altitude / m"))
-        clima.xutm = NullToNaN(DT_location.Rows(0)("UTMx"))
-        clima.yutm = NullToNaN(DT_location.Rows(0)("UTMy"))
+        clima.altitud = NullToZero(DT_location.Rows(0)("altitude / m"))
+        clima.xutm = NullToZero(DT_location.Rows(0)("UTMx"))
+        clima.yutm = NullToZero(DT_location.Rows(0)("UTMy"))
         ' code.clim keys both the Batch_Clim read below and the UPDATE in Button1_Click.
-        code.clim = NullToNaN(DT_location.Rows(0)("Climate_id"))
+        code.clim = NullToZero(DT_location.Rows(0)("Climate_id"))
 
         DataGridView1.Width = 660
         DataGridView1.Columns.Clear()
@@ -157,18 +157,18 @@ Partial Class Form2
             Call DIMENSIONA_VARIABLES_DE_CLIMA()
             For jj = 0 To 11
 
-                clima.T(jj + 1) = NullToNaN(DT_climate.Rows(jj)("Tavg"))
-                clima.Tmax(jj + 1) = NullToNaN(DT_climate.Rows(jj)("Tmax"))
-                clima.Tmin(jj + 1) = NullToNaN(DT_climate.Rows(jj)("Tmin"))
-                clima.HRmed(jj + 1) = NullToNaN(DT_climate.Rows(jj)("RHavg"))
-                clima.HRmax(jj + 1) = NullToNaN(DT_climate.Rows(jj)("RHmax"))
-                clima.HRmin(jj + 1) = NullToNaN(DT_climate.Rows(jj)("RHmin"))
-                clima.Rs(jj + 1) = NullToNaN(DT_climate.Rows(jj)("RADIAC"))
-                clima.insola(jj + 1) = NullToNaN(DT_climate.Rows(jj)("Sunlight / h"))
-                clima.viento(jj + 1) = NullToNaN(DT_climate.Rows(jj)("Wind_speed"))
-                clima.lluvia(jj + 1) = NullToNaN(DT_climate.Rows(jj)("R / mm"))
-                clima.frell(jj + 1) = NullToNaN(DT_climate.Rows(jj)("Rf / day"))
-                clima.evt0(jj + 1) = NullToNaN(DT_climate.Rows(jj)("ET0(DD) / mm"))
+                clima.T(jj + 1) = NullToZero(DT_climate.Rows(jj)("Tavg"))
+                clima.Tmax(jj + 1) = NullToZero(DT_climate.Rows(jj)("Tmax"))
+                clima.Tmin(jj + 1) = NullToZero(DT_climate.Rows(jj)("Tmin"))
+                clima.HRmed(jj + 1) = NullToZero(DT_climate.Rows(jj)("RHavg"))
+                clima.HRmax(jj + 1) = NullToZero(DT_climate.Rows(jj)("RHmax"))
+                clima.HRmin(jj + 1) = NullToZero(DT_climate.Rows(jj)("RHmin"))
+                clima.Rs(jj + 1) = NullToZero(DT_climate.Rows(jj)("RADIAC"))
+                clima.insola(jj + 1) = NullToZero(DT_climate.Rows(jj)("Sunlight / h"))
+                clima.viento(jj + 1) = NullToZero(DT_climate.Rows(jj)("Wind_speed"))
+                clima.lluvia(jj + 1) = NullToZero(DT_climate.Rows(jj)("R / mm"))
+                clima.frell(jj + 1) = NullToZero(DT_climate.Rows(jj)("Rf / day"))
+                clima.evt0(jj + 1) = NullToZero(DT_climate.Rows(jj)("ET0(DD) / mm"))
 
             Next jj
 

@@ -123,18 +123,18 @@ Module Module7_ii
                     For jj = 0 To Mmuestras - 1
                         ' The bottom depth is stored as Short, so it is rounded to whole
                         ' centimetres.
-                        profmuestra(jj + 1) = CShort(NullToNaN(tabla3.Rows(jj).Item("bottom / cm")))
-                        ArcM(jj + 1) = NullToNaN(tabla3.Rows(jj).Item("clay (%)"))
-                        AreM(jj + 1) = NullToNaN(tabla3.Rows(jj).Item("sand (%)"))
-                        HgsatM(jj + 1) = NullToNaN(tabla3.Rows(jj).Item("WCgsat"))
-                        HvccM(jj + 1) = NullToNaN(tabla3.Rows(jj).Item("WCvfc"))
-                        HvpmM(jj + 1) = NullToNaN(tabla3.Rows(jj).Item("WCvwp"))
-                        dapccM(jj + 1) = NullToNaN(tabla3.Rows(jj).Item("bdfc"))
-                        PedM(jj + 1) = NullToNaN(tabla3.Rows(jj).Item("stones (%)"))
-                        cceM(jj + 1) = NullToNaN(tabla3.Rows(jj).Item("CCE (%)"))
-                        moM(jj + 1) = NullToNaN(tabla3.Rows(jj).Item("SOM (%)"))
-                        yesoM(jj + 1) = NullToNaN(tabla3.Rows(jj).Item("Gypsum (%)"))
-                        log_pCO2M(jj + 1) = NullToNaN(tabla3.Rows(jj).Item("log pCO2"))
+                        profmuestra(jj + 1) = CShort(NullToZero(tabla3.Rows(jj).Item("bottom / cm")))
+                        ArcM(jj + 1) = NullToZero(tabla3.Rows(jj).Item("clay (%)"))
+                        AreM(jj + 1) = NullToZero(tabla3.Rows(jj).Item("sand (%)"))
+                        HgsatM(jj + 1) = NullToZero(tabla3.Rows(jj).Item("WCgsat"))
+                        HvccM(jj + 1) = NullToZero(tabla3.Rows(jj).Item("WCvfc"))
+                        HvpmM(jj + 1) = NullToZero(tabla3.Rows(jj).Item("WCvwp"))
+                        dapccM(jj + 1) = NullToZero(tabla3.Rows(jj).Item("bdfc"))
+                        PedM(jj + 1) = NullToZero(tabla3.Rows(jj).Item("stones (%)"))
+                        cceM(jj + 1) = NullToZero(tabla3.Rows(jj).Item("CCE (%)"))
+                        moM(jj + 1) = NullToZero(tabla3.Rows(jj).Item("SOM (%)"))
+                        yesoM(jj + 1) = NullToZero(tabla3.Rows(jj).Item("Gypsum (%)"))
+                        log_pCO2M(jj + 1) = NullToZero(tabla3.Rows(jj).Item("log pCO2"))
                     Next
                 Catch 'excepcion por si se vacía la tabla:
                     MsgBox("Missed soil data", MsgBoxStyle.Exclamation, "SALTIRSOIL_M")
@@ -172,9 +172,9 @@ Module Module7_ii
                     ' Exactly 12 monthly rows are read in month order. Fewer rows throw and land
                     ' in the Catch, and extra rows are ignored.
                     For jj = 0 To 11
-                        clima.lluvia(jj + 1) = NullToNaN(tabla4.Rows(jj).Item("R / mm"))
-                        clima.frell(jj + 1) = NullToNaN(tabla4.Rows(jj).Item("Rf / day"))
-                        clima.evt0(jj + 1) = NullToNaN(tabla4.Rows(jj).Item(col_evt))
+                        clima.lluvia(jj + 1) = NullToZero(tabla4.Rows(jj).Item("R / mm"))
+                        clima.frell(jj + 1) = NullToZero(tabla4.Rows(jj).Item("Rf / day"))
+                        clima.evt0(jj + 1) = NullToZero(tabla4.Rows(jj).Item(col_evt))
                     Next
                     'CLIMA DIARIO FALSO: R (diaria) y FRELL / EVT0 (diaria)
                     EVT0_DIARIA_MENS_EXTERNO()
@@ -200,9 +200,9 @@ Module Module7_ii
                         ' Annual crops need 12 growth rows in month order, each giving Kcb,
                         ' rooting depth and shaded area for that month.
                         For jj = 0 To 11
-                            Kcb(jj + 1) = NullToNaN(tabla5.Rows(jj).Item("Kcb"))
-                            prof(jj + 1) = NullToNaN(tabla5.Rows(jj).Item("rd / cm"))
-                            ASom(jj + 1) = NullToNaN(tabla5.Rows(jj).Item("shaded_area"))
+                            Kcb(jj + 1) = NullToZero(tabla5.Rows(jj).Item("Kcb"))
+                            prof(jj + 1) = NullToZero(tabla5.Rows(jj).Item("rd / cm"))
+                            ASom(jj + 1) = NullToZero(tabla5.Rows(jj).Item("shaded_area"))
                         Next
 
                         Dim cmd6 As New OleDb.OleDbCommand
@@ -219,13 +219,13 @@ Module Module7_ii
                         For jj = 0 To 11
                             ' Annual crop irrigation is one row with a column per month. The
                             ' column names are built from Imonth and Ifmonth plus the unit suffix.
-                            riego.vol(jj + 1) = NullToNaN(tabla6.Rows(0)(Imonth(jj) & " / mm"))
-                            riego.frer(jj + 1) = NullToNaN(tabla6.Rows(0)(Ifmonth(jj) & " / day"))
+                            riego.vol(jj + 1) = NullToZero(tabla6.Rows(0)(Imonth(jj) & " / mm"))
+                            riego.frer(jj + 1) = NullToZero(tabla6.Rows(0)(Ifmonth(jj) & " / day"))
                         Next
-                        riego.fw = NullToNaN(tabla6.Rows(0).Item("wetted_soil"))
+                        riego.fw = NullToZero(tabla6.Rows(0).Item("wetted_soil"))
 
                         ' The four %ET percentages become fractions, so 25 gives 0.25.
-                        For jj = 1 To 4 : fraction_evt(jj) = NullToNaN(tabla6.Rows(0).Item(ETquarter(jj - 1))) / 100 : Next
+                        For jj = 1 To 4 : fraction_evt(jj) = NullToZero(tabla6.Rows(0).Item(ETquarter(jj - 1))) / 100 : Next
                     Catch 'excepcion por si se vacía la tabla:
                         MsgBox("Missed crop or irrigation data", MsgBoxStyle.Exclamation, "SALTIRSOIL_M")
                         MsgBox(Err.Description, vbInformation, "SALTIRSOIL_M")
@@ -247,11 +247,11 @@ Module Module7_ii
                         For jj = 0 To 11
                             ' Tree growth is one row per crop. nr3 - 1 takes the last row if
                             ' several match, and an empty result throws into the Catch.
-                            Kcb(jj + 1) = NullToNaN(tabla5.Rows(nr3 - 1)(Kcbmonth(jj)))
+                            Kcb(jj + 1) = NullToZero(tabla5.Rows(nr3 - 1)(Kcbmonth(jj)))
                         Next
-                        prof_raiz_max = NullToNaN(tabla5.Rows(nr3 - 1).Item("rd / cm"))
+                        prof_raiz_max = NullToZero(tabla5.Rows(nr3 - 1).Item("rd / cm"))
                         'AS_suelo ahora es simulada:
-                        AS_suelo = NullToNaN(tabla5.Rows(nr3 - 1).Item("Shaded_Area_fraction"))
+                        AS_suelo = NullToZero(tabla5.Rows(nr3 - 1).Item("Shaded_Area_fraction"))
                         'COEF_MAX(): Calcula los valores máximos de Kcb (Kcbmax) en cultivos leñosos.
                         'PROF_RAIZ_MENS(): Calcula la profundidad radicular (Prr_m) mensual en cm.
                         'AREA_SOMBREADA_MENS(): Calcula la fracción de área sombreada.
@@ -274,12 +274,12 @@ Module Module7_ii
                             ' Tree irrigation is stored as an annual total times a monthly share.
                             ' For example, Iannual 600 mm with a January share of 0.05 gives
                             ' riego.vol(1) = 30 mm. Irrigation frequency is built the same way.
-                            riego.vol(jj + 1) = NullToNaN(tabla6.Rows(nr4 - 1).Item("Iannual / mm")) * NullToNaN(tabla6.Rows(nr4 - 1)(Imonth(jj) & " / Iannual"))
-                            riego.frer(jj + 1) = NullToNaN(tabla6.Rows(nr4 - 1).Item("Ifannual / day")) * NullToNaN(tabla6.Rows(nr4 - 1)(Ifmonth(jj) & " / Ifannual"))
+                            riego.vol(jj + 1) = NullToZero(tabla6.Rows(nr4 - 1).Item("Iannual / mm")) * NullToZero(tabla6.Rows(nr4 - 1)(Imonth(jj) & " / Iannual"))
+                            riego.frer(jj + 1) = NullToZero(tabla6.Rows(nr4 - 1).Item("Ifannual / day")) * NullToZero(tabla6.Rows(nr4 - 1)(Ifmonth(jj) & " / Ifannual"))
                         Next
-                        riego.fw = NullToNaN(tabla6.Rows(0).Item("wetted_soil"))
+                        riego.fw = NullToZero(tabla6.Rows(0).Item("wetted_soil"))
 
-                        For jj = 1 To 4 : fraction_evt(jj) = NullToNaN(tabla6.Rows(0).Item(ETquarter(jj - 1))) / 100 : Next
+                        For jj = 1 To 4 : fraction_evt(jj) = NullToZero(tabla6.Rows(0).Item(ETquarter(jj - 1))) / 100 : Next
                     Catch 'excepcion por si se vacía la tabla:
                         MsgBox("Missed crop or irrigation data", MsgBoxStyle.Exclamation, "SALTIRSOIL_M")
                         MsgBox(Err.Description, vbInformation, "SALTIRSOIL_M")
@@ -303,9 +303,9 @@ Module Module7_ii
                         For jj = 3 To 9
                             ' CTmens columns 3 to 9 take sodium through sulfate, with ionstr index
                             ' jj - 3. Alkalinity, ionstr(7), goes only to alcmens.
-                            CTmens(ii + 1, jj) = NullToNaN(tabla5.Rows(ii).Item(ionstr(jj - 3)))
+                            CTmens(ii + 1, jj) = NullToZero(tabla5.Rows(ii).Item(ionstr(jj - 3)))
                         Next
-                        alcmens(ii + 1) = NullToNaN(tabla5.Rows(ii).Item(ionstr(7)))
+                        alcmens(ii + 1) = NullToZero(tabla5.Rows(ii).Item(ionstr(7)))
                     Next
                 Catch 'excepcion por si se vacía la tabla:
                     MsgBox("Missed water quality data", MsgBoxStyle.Exclamation, "SALTIRSOIL_M")
@@ -534,8 +534,7 @@ Module Module7_ii
             .Refresh()
         End With
     End Sub
-    Function NullToNaN(ByVal oValue As Object) As Double
-        Dim dblReturnValue As Double = Double.NaN
+    Function NullToZero(ByVal oValue As Object) As Double
         If Not IsNothing(oValue) AndAlso Convert.IsDBNull(oValue) = False Then
             If IsNumeric(oValue) _
                Then Return Convert.ToDouble(oValue)
