@@ -345,10 +345,8 @@ Module Module7_ii
                             Csol.med(jj - 2, sol) = 1000 * ion(jj).Ctotal
                         Next
                         Csol.med(8, sol) = 1000 * Alk : Csol.med(9, sol) = pH : Csol.med(10, sol) = ECmed.valor
-                        ' 172.1656 and 100.0869 are the molar masses of gypsum and calcium
-                        ' carbonate.
-                        yeso_anual(1, sol) = 0.1 * CaSO4s * Hg_sol_sim * 172.1656
-                        cce_anual(1, sol) = 0.1 * CaCO3s * Hg_sol_sim * 100.0869
+                        yeso_anual(1, sol) = 0.1 * CaSO4s * Hg_sol_sim * Myeso
+                        cce_anual(1, sol) = 0.1 * CaCO3s * Hg_sol_sim * Mcalc
                         ' These differences are what the SSol table exports as Gypsum_inc and
                         ' CCE_inc.
                         Dyeso_anual(sol) = yeso_anual(1, sol) - yeso_anual(0, sol)
@@ -366,7 +364,7 @@ Module Module7_ii
                             Next
                             Csol.mens(mes, 8, sol) = 1000 * Alk : Csol.mens(mes, 9, sol) = pH : Csol.mens(mes, 10, sol) = ECmed.valor
                             'Exportador de resultados:
-                            yeso_mensual(mes, sol) = 0.1 * CaSO4s * Hg_sol_sim * 172.1656
+                            yeso_mensual(mes, sol) = 0.1 * CaSO4s * Hg_sol_sim * Myeso
                         Next 'meses
                     End If
                 Next 'soluciones
