@@ -386,16 +386,16 @@ Module Module5
         Next capa
     End Sub
     ''' <summary>
-    ''' ped here is the pedotransfer switch, not stone content: 0 averages the measured water
-    ''' contents, 1 the texture and organic matter; the other properties are averaged in both cases.
+    ''' pedotransfer 0 averages the measured water contents, 1 the texture and organic matter; the
+    ''' other properties are averaged in both cases.
     ''' </summary>
-    Public Sub PROP_FISICAS_CAPA(ByRef capa, ByRef muestra, ByRef coc, ByRef ped)
-        If ped = 0 Then
+    Public Sub PROP_FISICAS_CAPA(ByRef capa, ByRef muestra, ByRef coc, ByRef pedotransfer)
+        If pedotransfer = 0 Then
             suelo.Hgsat(capa) = suelo.Hgsat(capa) + suelo.HgsatM(muestra) * coc
             suelo.Hvcc(capa) = suelo.Hvcc(capa) + suelo.HvccM(muestra) * coc
             suelo.Hvpm(capa) = suelo.Hvpm(capa) + suelo.HvpmM(muestra) * coc
         End If
-        If ped = 1 Then
+        If pedotransfer = 1 Then
             suelo.are(capa) = suelo.are(capa) + suelo.AreM(muestra) * coc
             suelo.arc(capa) = suelo.arc(capa) + suelo.ArcM(muestra) * coc
             suelo.mo(capa) = suelo.mo(capa) + suelo.moM(muestra) * coc
