@@ -253,8 +253,6 @@ Module Module1
     End Sub
 
     Public Sub BALANCE_SAL()
-        Dim tipfic As String
-
         ' For example, 10 layers over 100 with prof_factor_cc 30 gives 3 layers.
         If prof_disc <> 0 Then capas_factor_cc = capas_disc * prof_factor_cc / prof_disc
         Call DENSAP_PROMEDIO()
@@ -265,10 +263,8 @@ Module Module1
         Call CALCITA_YESO_PROMEDIO()
         If pedotransfer = 1 Then
             Call TEXT_MOS_PROMEDIO()
-            tipfic = "saturación"
-            Hgsaturacion = HGRAVBBV(arcilla, arena, matorg, carbonato, tipfic)
-            tipfic = "capacidad de campo"
-            Hgcap_camp = HGRAVBBV(arcilla, arena, matorg, carbonato, tipfic)
+            Hgsaturacion = HGRAVBBV(arcilla, arena, matorg, carbonato, "saturación")
+            Hgcap_camp = HGRAVBBV(arcilla, arena, matorg, carbonato, "capacidad de campo")
             Hvcap_camp = Hgcap_camp * dens_ap_cc
         End If
 
@@ -489,7 +485,7 @@ Module Module1
 
             multiplo = num + sumando
             i = i + 1
-        Loop Until CDbl((multiplo) Mod factor) = 0
+        Loop Until (multiplo Mod factor) = 0
     End Function
     Function DECI(ByRef num As Double) As Double
         ' The \ operator rounds num to the nearest Long first, so the difference lies within half
@@ -522,15 +518,12 @@ Module Module1
     ''' ind runs 1 to 12. An idioma other than 0 or 1 returns Nothing.
     ''' </summary>
     Function MESBREV(ByRef ind As Short, ByVal idioma As Integer) As String
-        Dim meses_espa, meses_ing, monthtitle, month As Object
-        monthtitle = New Object() {"Ene", "Feb", "Mar", "Abr", "May", "Jun", "Jul", "Ago", "Sep", "Oct", "Nov", "Dic"}
-        meses_espa = monthtitle
-        monthtitle = New Object() {"Jan", "Feb", "Mar", "Apr", "May", "Jun", "Jul", "Aug", "Sep", "Oct", "Nov", "Dec"}
-        meses_ing = monthtitle
+        Dim meses_espa, meses_ing As Object
+        meses_espa = New Object() {"Ene", "Feb", "Mar", "Abr", "May", "Jun", "Jul", "Ago", "Sep", "Oct", "Nov", "Dic"}
+        meses_ing = New Object() {"Jan", "Feb", "Mar", "Apr", "May", "Jun", "Jul", "Aug", "Sep", "Oct", "Nov", "Dec"}
 
         If idioma = 0 Then
-            month = meses_espa
-            MESBREV = month(ind - 1)
+            MESBREV = meses_espa(ind - 1)
         End If
         If idioma = 1 Then
             MESBREV = meses_ing(ind - 1)

@@ -394,7 +394,7 @@ Module Module2
 	Public Function DIACALENDARIO(ByVal dia_juliano As Integer) As String
 		
 		Dim fecha_dia, fecha_mes As String
-		Dim j, dia_juliano1, fecha_dia1, n_anyos As Integer
+		Dim dia_juliano1, fecha_dia1, n_anyos As Integer
 		Dim dias_mes, meses As Object
 		
 		' Definición del array dias_mes
@@ -470,8 +470,6 @@ Module Module2
 		
 		Dim ddd As String ' Día
 		Dim mmd As String ' Mes
-		Dim diaes As String ' Día-Mes en castellano
-		Dim diaen As String ' Día-Mes en inglés
 		
 		' Definición de los arrays meses de toda la función
 		' ------------------------------------------------------
@@ -546,11 +544,9 @@ Module Module2
 		Select Case idioma
 			' "0402" gives "4 de febrero" or "February 4th".
 			Case 0
-				diaes = ddd & " de " & mmd
-				NOMDIA = diaes
+				NOMDIA = ddd & " de " & mmd
 			Case 1
-				diaen = mmd & " " & ddd
-				NOMDIA = diaen
+				NOMDIA = mmd & " " & ddd
 		End Select
 		
 	End Function

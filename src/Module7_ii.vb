@@ -404,7 +404,7 @@ Module Module7_ii
                 For mes = 1 To 12
                     ' Moisture values are scaled by 100 to percent, both the mean and the value at
                     ' layer capas_factor_cc.
-                    insert_Moist = "INSERT INTO Output_Moist_" & fecha & " ([FID], [month], [FMmean_%], [FCmean_%], [FMsimdepth_%], [FCsimdepth_%]) VALUES('" & code.sim & "', '" & CInt(mes) & "', '" & 100 * Hvshc_mens(mes) & "', '" & 100 * Hvcap_camp & "', '" & 100 * Hvshc(mes, capas_factor_cc) & "', '" & 100 * suelo.Hvcc(capas_factor_cc) & "')"
+                    insert_Moist = "INSERT INTO Output_Moist_" & fecha & " ([FID], [month], [FMmean_%], [FCmean_%], [FMsimdepth_%], [FCsimdepth_%]) VALUES('" & code.sim & "', '" & mes & "', '" & 100 * Hvshc_mens(mes) & "', '" & 100 * Hvcap_camp & "', '" & 100 * Hvshc(mes, capas_factor_cc) & "', '" & 100 * suelo.Hvcc(capas_factor_cc) & "')"
                     Dim cmd14 As OleDb.OleDbCommand = New OleDb.OleDbCommand(insert_Moist, CN)
                     cmd14.ExecuteNonQuery()
                 Next
@@ -413,7 +413,7 @@ Module Module7_ii
                 For sol = 1 To 6
                     If solmodel(sol) Then
                         For mes = 1 To 12
-                            insert_Salt = "INSERT INTO Output_Salt_" & fecha & " ([FID], [month], [soil solution], [sodium / mM], [potassium / mM], " & "[calcium / mM], [magnesium / mM], [chloride / mM], [nitrate / mM], [sulfate / mM], " & "[alkalinity / mN], [pH], [EC25 / dSm]) VALUES('" & code.sim & "', '" & CInt(mes) & "', '" & nombre_sol(sol - 1) & "', " & "'" & Csol.mens(mes, 1, sol) & "','" & Csol.mens(mes, 2, sol) & "','" & Csol.mens(mes, 3, sol) & "', " & "'" & Csol.mens(mes, 4, sol) & "','" & Csol.mens(mes, 5, sol) & "','" & Csol.mens(mes, 6, sol) & "', " & "'" & Csol.mens(mes, 7, sol) & "','" & Csol.mens(mes, 8, sol) & "','" & Csol.mens(mes, 9, sol) & "', " & "'" & Csol.mens(mes, 10, sol) & "')"
+                            insert_Salt = "INSERT INTO Output_Salt_" & fecha & " ([FID], [month], [soil solution], [sodium / mM], [potassium / mM], " & "[calcium / mM], [magnesium / mM], [chloride / mM], [nitrate / mM], [sulfate / mM], " & "[alkalinity / mN], [pH], [EC25 / dSm]) VALUES('" & code.sim & "', '" & mes & "', '" & nombre_sol(sol - 1) & "', " & "'" & Csol.mens(mes, 1, sol) & "','" & Csol.mens(mes, 2, sol) & "','" & Csol.mens(mes, 3, sol) & "', " & "'" & Csol.mens(mes, 4, sol) & "','" & Csol.mens(mes, 5, sol) & "','" & Csol.mens(mes, 6, sol) & "', " & "'" & Csol.mens(mes, 7, sol) & "','" & Csol.mens(mes, 8, sol) & "','" & Csol.mens(mes, 9, sol) & "', " & "'" & Csol.mens(mes, 10, sol) & "')"
                             Dim cmd15 As OleDb.OleDbCommand = New OleDb.OleDbCommand(insert_Salt, CN)
                             cmd15.ExecuteNonQuery()
                         Next
@@ -453,7 +453,7 @@ Module Module7_ii
         End If
         ' The time follows as hours, minutes and seconds in digits (14:05:09 gives 140509), so
         ' every output table name is a plain name whatever the culture.
-        fecha = CInt(DateTime.Now.Year()).ToString & "_" & cero_mes & CInt(DateTime.Now.Month).ToString & "_" & cero_dia & CInt(DateTime.Now.Day).ToString & "_" & DateTime.Now.ToString("HHmmss")
+        fecha = DateTime.Now.Year.ToString & "_" & cero_mes & DateTime.Now.Month.ToString & "_" & cero_dia & DateTime.Now.Day.ToString & "_" & DateTime.Now.ToString("HHmmss")
 
     End Sub
     ''' <summary>
